@@ -1438,7 +1438,7 @@ Public Class ctrlDeviceCatalogue
                                 iconfile = clsInifile.GetSettingIni(m_Source.PACTware.Path & "ICONS\ICONS.INI", "VENDORICONS", .Vendor, "")
                                 If iconfile <> "" Then
                                     Try
-                                        img = Image.FromFile(m_Source.PACTware.Path & "ICONS\" & iconfile)
+                                        img = Image.FromFile(IO.Path.Combine(m_Source.PACTware.Path, "ICONS", iconfile))
                                         imgTree.Images.Add(img)
                                         imgindex = imgTree.Images.Count - 1
                                     Catch ex As Exception
