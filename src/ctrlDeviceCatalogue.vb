@@ -899,13 +899,20 @@ Public Class ctrlDeviceCatalogue
 
             ' m_CurrentLCID is 0 only before the first call, so the list control is recreated only
             ' on later language changes. Assigning the WithEvents field moves the ItemCountChanged
-            ' handler to the new instance, and UpdateNode refills it.
+            ' handler to the new instance; the handlers that New adds, the mode and the language are
+            ' given to it here, and UpdateNode refills it.
             If m_CurrentLCID <> 0 Then
                 pnlList.SuspendLayout()
                 pnlList.Controls.Remove(ctrlDeviceList)
                 ctrlDeviceList.Dispose()
                 ctrlDeviceList = New PWUtil.Catalogue.Controls.ctrlDeviceList()
                 ctrlDeviceList.Dock = DockStyle.Fill
+                AddHandler ctrlDeviceList.ItemSelected, AddressOf ctrlDeviceList_ItemSelected
+                AddHandler ctrlDeviceList.ItemDblClicked, AddressOf ctrlDeviceList_ItemDblClicked
+                AddHandler ctrlDeviceList.ItemCheckedChanged, AddressOf ctrlDeviceList_ItemCheckedChanged
+                AddHandler ctrlDeviceList.ItemShowContextMenu, AddressOf ctrlDeviceList_ItemShowContextMenu
+                ctrlDeviceList.SetMode(m_Mode, m_UserFlags(3))
+                ctrlDeviceList.SetLanguage(m_Language)
                 pnlList.Controls.Add(ctrlDeviceList)
                 pnlList.ResumeLayout()
                 UpdateNode(GetActivatedTree())
