@@ -599,11 +599,12 @@ Public Class ctrlDeviceCatalogue
     ''' <summary>
     ''' m_TreeViewWidth holds the width to restore while the tree is collapsed; 0 means none is
     ''' held. Showing the tree restores that width once and resets it to 0. Hiding stores the
-    ''' current width only if none is held, then collapses the panel and disables the splitter.
+    ''' current width only if none is held, then hides the panel and disables the splitter.
     ''' Image 0 with the left arrow means visible; image 1 with the right arrow means hidden.
     ''' </summary>
     Private Sub UpdateTreeView()
         splitVertical.Enabled = m_TreeViewVisible
+        pnlLeft.Visible = m_TreeViewVisible
         If m_TreeViewVisible Then
             If m_TreeViewWidth > 0 Then
                 pnlLeft.Width = m_TreeViewWidth
@@ -614,7 +615,6 @@ Public Class ctrlDeviceCatalogue
             If m_TreeViewWidth = 0 Then
                 m_TreeViewWidth = pnlLeft.Width
             End If
-            pnlLeft.Width = 0
             pnlTree.Visible = False
         End If
 		TitleBar1.ArrowButton = CType(IIf(m_TreeViewVisible, Global.Crownwood.DotNetMagic.Controls.ArrowButton.Left, Global.Crownwood.DotNetMagic.Controls.ArrowButton.Right), Crownwood.DotNetMagic.Controls.ArrowButton)
@@ -899,13 +899,14 @@ Public Class ctrlDeviceCatalogue
 
             ' m_CurrentLCID is 0 only before the first call, so the list control is recreated only
             ' on later language changes. Assigning the WithEvents field moves the ItemCountChanged
-            ' handler to the new instance; the handlers that New adds, the mode and the language are
-            ' given to it here, and UpdateNode refills it.
+            ' handler to the new instance; its name (the key of its layout), the handlers that New
+            ' adds, the mode and the language are given to it here, and UpdateNode refills it.
             If m_CurrentLCID <> 0 Then
                 pnlList.SuspendLayout()
                 pnlList.Controls.Remove(ctrlDeviceList)
                 ctrlDeviceList.Dispose()
                 ctrlDeviceList = New PWUtil.Catalogue.Controls.ctrlDeviceList()
+                ctrlDeviceList.Name = "ctrlDeviceList"
                 ctrlDeviceList.Dock = DockStyle.Fill
                 AddHandler ctrlDeviceList.ItemSelected, AddressOf ctrlDeviceList_ItemSelected
                 AddHandler ctrlDeviceList.ItemDblClicked, AddressOf ctrlDeviceList_ItemDblClicked
@@ -1076,7 +1077,7 @@ Public Class ctrlDeviceCatalogue
             clsRegistry.SaveSettingExt(m_Section, path, "ControlSize", Width & "x" & Height)
         End If
         clsRegistry.SaveSettingExt(m_Section, path, "TreeViewVisible", CStr(IIf(m_TreeViewVisible, "1", "0")))
-        ' While the tree is hidden, pnlLeft is 0 wide, so the width kept from before collapsing is
+        ' While the tree is hidden, pnlLeft is hidden, so the width kept from before hiding is
         ' stored instead.
         clsRegistry.SaveSettingExt(m_Section, path, "TreeViewWidth", CStr(IIf(m_TreeViewVisible, pnlLeft.Width, m_TreeViewWidth)))
         clsRegistry.SaveSettingExt(m_Section, path, "ShowHiddenDevices", CStr(IIf(m_ShowHidden, "1", "0")))

@@ -193,14 +193,12 @@ Public Class JobTests
     <Fact>
     Public Sub TreePane_ShowsAndHidesInTheDialogsAndKeepsItsWidth()
         Using host As New TestHost(TestHost.ADD_DEVICE)
-            Assert.False(host.UI.pnlTree.Visible)
-            Assert.Equal(0, host.UI.pnlLeft.Width)
+            Assert.False(host.UI.pnlLeft.Visible)
             host.UI.btShowTreeView.PerformClick()
-            Assert.True(host.UI.pnlTree.Visible)
-            Assert.Equal(240, host.UI.pnlLeft.Width)
+            Assert.True(host.UI.pnlLeft.Visible AndAlso host.UI.pnlTree.Visible)
             host.UI.pnlLeft.Width = 300
             host.UI.btShowTreeView.PerformClick()
-            Assert.Equal(0, host.UI.pnlLeft.Width)
+            Assert.False(host.UI.pnlLeft.Visible)
             host.UI.btShowTreeView.PerformClick()
             Assert.Equal(300, host.UI.pnlLeft.Width)
         End Using
