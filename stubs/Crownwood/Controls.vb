@@ -101,7 +101,7 @@ Namespace Crownwood.DotNetMagic.Controls
         End Property
 
         ''' <summary>The square of the arrow, in client coordinates.</summary>
-        Public ReadOnly Property ButtonRectangle As Rectangle
+        Private ReadOnly Property ButtonRectangle As Rectangle
             Get
                 Dim size As Integer = If(m_Direction = Common.LayoutDirection.Vertical, Width, Height)
                 Return New Rectangle(0, 0, size, size)

@@ -78,14 +78,11 @@ Namespace Frame
     Public Class clsProjectNode
         Implements IPACTwareProjectNode
 
-        Public Sub New(catalogueObject As IPACTwareCatalogueNode, parent As clsProjectNode)
+        Public Sub New(catalogueObject As IPACTwareCatalogueNode)
             Me.CatalogueObject = catalogueObject
-            Me.Parent = parent
         End Sub
 
         Public ReadOnly Property CatalogueObject As IPACTwareCatalogueNode Implements IPACTwareProjectNode.CatalogueObject
-        ''' <summary>Nothing for a root node.</summary>
-        Public ReadOnly Property Parent As clsProjectNode
         Public ReadOnly Property Children As New List(Of clsProjectNode)
 
         Public Overrides Function ToString() As String

@@ -60,16 +60,16 @@ Namespace Frame
         Private Sub ReadProject()
             m_ProjectNodes = New List(Of clsProjectNode)
             m_SelectedProjectNode = Nothing
-            ReadProjectNodes(Load().Element("project"), Nothing, m_ProjectNodes)
+            ReadProjectNodes(Load().Element("project"), m_ProjectNodes)
         End Sub
 
-        Private Sub ReadProjectNodes(parentElement As XElement, parent As clsProjectNode, list As List(Of clsProjectNode))
+        Private Sub ReadProjectNodes(parentElement As XElement, list As List(Of clsProjectNode))
             If parentElement Is Nothing Then Return
             For Each e As XElement In parentElement.Elements("node")
-                Dim node As New clsProjectNode(FindCatalogueNode(e.@entry), parent)
+                Dim node As New clsProjectNode(FindCatalogueNode(e.@entry))
                 list.Add(node)
                 If If(CType(e.Attribute("selected"), Boolean?), False) Then m_SelectedProjectNode = node
-                ReadProjectNodes(e, node, node.Children)
+                ReadProjectNodes(e, node.Children)
             Next
         End Sub
 
@@ -181,7 +181,7 @@ Namespace Frame
         ''' <summary>Adds a project node for the entry below projectNode (a root when Nothing), raises ProjectChanged.</summary>
         Public Function ProjectAddCatalogueNode(id As String, projectNode As IPACTwareProjectNode, node As IPACTwareCatalogueNode) As IPACTwareProjectNode Implements IPACTwareUserInterfaceAction.ProjectAddCatalogueNode
             Dim parent As clsProjectNode = DirectCast(projectNode, clsProjectNode)
-            Dim added As New clsProjectNode(node, parent)
+            Dim added As New clsProjectNode(node)
             If parent Is Nothing Then m_ProjectNodes.Add(added) Else parent.Children.Add(added)
             RaiseEvent ProjectChanged(Me, System.EventArgs.Empty)
             Return added

@@ -29,12 +29,6 @@ Namespace Frame
             End Get
         End Property
 
-        Public ReadOnly Property Kernel As clsKernel
-            Get
-                Return m_Kernel
-            End Get
-        End Property
-
         ''' <summary>Creates the UI for the class id (Nothing when the add-in has none), places it and
         ''' gives it the kernel's language.</summary>
         Public Function Open(classId As String) As ctrlPWBase

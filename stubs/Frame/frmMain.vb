@@ -57,13 +57,6 @@ Namespace Frame
             Open(CCLASSID_CATALOGUE_CONTROL)
         End Sub
 
-        ''' <summary>The project tree: each node's Tag is its clsProjectNode.</summary>
-        Public ReadOnly Property ProjectTree As TreeView
-            Get
-                Return m_Tree
-            End Get
-        End Property
-
         ''' <summary>The UI fills the right-hand side.</summary>
         Protected Overrides Sub PlaceUI(ui As ctrlPWBase)
             ui.Dock = DockStyle.Fill

@@ -21,7 +21,6 @@ Namespace PWUtil.Catalogue.Controls
         Private ReadOnly m_Search As New TextBox()
         Private m_Items As New List(Of clsCatalogueItem)
         Private m_Mode As enumCtrlMode = enumCtrlMode.Catalogue
-        Private m_CanAdd As Boolean
         Private m_SearchPanelVisible As Boolean = True
         Private m_ItemCount As Integer
         Private m_AllItemCount As Integer
@@ -127,7 +126,6 @@ Namespace PWUtil.Catalogue.Controls
         ''' <summary>Check boxes in CatalogueAdmin mode only.</summary>
         Public Sub SetMode(mode As enumCtrlMode, canAdd As Boolean)
             m_Mode = mode
-            m_CanAdd = canAdd
             Fill()
         End Sub
 

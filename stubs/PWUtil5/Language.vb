@@ -26,12 +26,10 @@ Namespace PWUtil5
     Public Class clsControlLanguageHelper
         Private ReadOnly m_Language As clsLanguage
         Private ReadOnly m_Control As Control
-        Private ReadOnly m_ToolTip As ToolTip
 
         Public Sub New(language As clsLanguage, control As Control, tooltip As ToolTip)
             m_Language = language
             m_Control = control
-            m_ToolTip = tooltip
         End Sub
 
         Public Sub Update()
