@@ -48,7 +48,7 @@ Namespace Frame
         End Sub
 
         ''' <summary>Unloads the UI (it saves its settings), once.</summary>
-        Public Sub UnloadUI()
+        Private Sub UnloadUI()
             If m_UI IsNot Nothing AndAlso Not m_Unloaded Then
                 m_Unloaded = True
                 m_UI.Unload()
