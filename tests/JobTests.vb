@@ -230,7 +230,8 @@ Public Class JobTests
 
     <Fact>
     Public Sub Language_TextsTitlesCaptionsAndAChangeRebuildsAJoinedList()
-        Using host As New TestHost(TestHost.CATALOGUE)
+        Dim registry As String = "Software\PWCatalogueTests\" & Guid.NewGuid().ToString("N")
+        Using host As New TestHost(TestHost.CATALOGUE, registry:=registry)
             Assert.Equal("Vendor", host.UI.TabPageCompany.Title)
             Assert.Equal("Gruppe", host.UI.TabPageGroup.Title)
             Assert.Equal("Done", host.UI.btOk.Text)
@@ -246,6 +247,13 @@ Public Class JobTests
             Assert.Equal("D1,D2,G1,U1,V1,V2", host.Rows())
             host.Pick("V1")
             Assert.Equal("V1", host.Kernel.SelectedCatalogueNode.Id)
+            host.DoubleClick("V1")
+            Assert.Equal("V1", host.ProjectNode("G1").Children.Single().CatalogueObject.Id)
+            Assert.True(host.ContextMenuOf("V1").MenuItems(1).Enabled)
+            host.UI.ctrlDeviceList.List.Columns(0).Width = 77
+        End Using
+        Using host As New TestHost(TestHost.CATALOGUE, registry:=registry)
+            Assert.Equal(77, host.UI.ctrlDeviceList.List.Columns(0).Width)
         End Using
     End Sub
 

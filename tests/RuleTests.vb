@@ -66,10 +66,11 @@ Public Class RuleTests
             Assert.Empty(host.ProjectNode("G1").Children)
         End Using
         Using host As New TestHost(TestHost.CATALOGUE)
-            ' The project node D1 supports Bus P1: G1 requires it, V1 (HART) does not fit.
+            ' The project node D1 supports Bus P1: G1 requires it; V1 (HART) and V2 (another Bus, P2) do not fit.
             host.Kernel.SelectProjectNode(host.ProjectNode("D1"))
             Assert.True(host.ContextMenuOf("G1").MenuItems(1).Enabled)
             Assert.False(host.ContextMenuOf("V1").MenuItems(1).Enabled)
+            Assert.False(host.ContextMenuOf("V2").MenuItems(1).Enabled)
             ' With no project node only entries that require no protocol can be added.
             host.Kernel.SelectProjectNode(Nothing)
             Assert.True(host.ContextMenuOf("D1").MenuItems(1).Enabled)
