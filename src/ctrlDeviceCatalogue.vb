@@ -972,6 +972,7 @@ Public Class ctrlDeviceCatalogue
                     m_LoadedDeviceCatalog = Nothing
                 End If
                 RemoveHandler m_PWBO.Action.ScanDeviceCatalogueEvent, AddressOf Action_ScanDeviceCatalogue
+                RemoveHandler m_PWBO.Action.NewProjectEvent, AddressOf Action_NewProject
                 RemoveHandler m_PWBO.SetSelectedCatalogueNodeEvent, AddressOf Kernel_OnSelectCatalogueNode
                 RemoveHandler m_PWBO.SetSelectedProjectNodeEvent, AddressOf Kernel_SetSelectedProjectNodeEvent
 
@@ -1090,14 +1091,17 @@ Public Class ctrlDeviceCatalogue
 
 	''' <summary>
 	''' Caches the protocols supported by the selected project node's catalogue object for
-	''' UpdateNode; Nothing means no project node is selected. The list is re-filtered here only
-	''' when compatible-only is on.
+	''' UpdateNode; Nothing means no project node is selected, and a node without a catalogue object
+	''' supports none, as for the context menu's Add. The list is re-filtered here only when
+	''' compatible-only is on.
 	''' </summary>
 	Private Sub SetSelectedProjectNode()
 		Dim project As IPACTwareProjectNode = m_PWBO.SelectedProjectNode
 
 		If project Is Nothing Then
 			m_SupoortedProtcol = Nothing
+		ElseIf project.CatalogueObject Is Nothing Then
+			m_SupoortedProtcol = New List(Of PACTwareProtocol)().AsReadOnly()
 		Else
 			m_SupoortedProtcol = project.CatalogueObject.SupportedProtocols
 		End If
@@ -1448,6 +1452,7 @@ Public Class ctrlDeviceCatalogue
                                     Try
                                         img = Image.FromFile(IO.Path.Combine(m_Source.PACTware.Path, "ICONS", iconfile))
                                         imgTree.Images.Add(img)
+                                        img.Dispose()
                                         imgindex = imgTree.Images.Count - 1
                                     Catch ex As Exception
                                         imgindex = 5

@@ -178,6 +178,10 @@ Public Class JobTests
 
             host.UI.chkOnlyCompatibleDevices.Checked = True
             Assert.Equal("U1,V1", host.Rows())
+            ' A project node without a catalogue object supports no protocol.
+            host.Kernel.SelectProjectNode(New Frame.clsProjectNode(Nothing))
+            host.Pump()
+            Assert.Equal("", host.Rows())
             host.Kernel.SelectProjectNode(host.ProjectNode("D1"))
             host.Pump()
             Assert.Equal("G1", host.Rows())
