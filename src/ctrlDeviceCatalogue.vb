@@ -69,7 +69,7 @@ Public Class ctrlDeviceCatalogue
 	Private m_TreeViewVisible As Boolean
 	Private m_TreeViewWidth As Integer
 	Private m_ShowHidden As Boolean
-    Private m_OnlyComatible As Boolean = False
+    Private m_OnlyCompatible As Boolean = False
     Private m_OnlyInstalled As Boolean = True
 	Private m_bDirty As Boolean = False
 
@@ -88,9 +88,9 @@ Public Class ctrlDeviceCatalogue
 	Private m_ColProt As clsCollection
 	Private m_Section As String = ""
 	Private m_UserFlags(5) As Boolean
-    Private m_TrewViewWidthInit As Boolean = True
+    Private m_TreeViewWidthInit As Boolean = True
 
-    Private m_SupoortedProtcol As ReadOnlyCollection(Of PACTwareProtocol) = Nothing
+    Private m_SupportedProtocols As ReadOnlyCollection(Of PACTwareProtocol) = Nothing
 
     Private Shared m_LoadedDeviceCatalog As ctrlDeviceCatalogue = Nothing
 
@@ -703,8 +703,8 @@ Public Class ctrlDeviceCatalogue
 		Try
 			PWDebug.TraceIn()
 
-			If m_OnlyComatible <> chkOnlyCompatibleDevices.Checked Then
-				m_OnlyComatible = chkOnlyCompatibleDevices.Checked
+			If m_OnlyCompatible <> chkOnlyCompatibleDevices.Checked Then
+				m_OnlyCompatible = chkOnlyCompatibleDevices.Checked
                 ' Compatibility changes only the filter and not the trees, so re-filtering is
                 ' enough. The other two boxes change which tree nodes exist, so they rebuild.
                 UpdateNode(GetActivatedTree())
@@ -934,8 +934,8 @@ Public Class ctrlDeviceCatalogue
 
             ' Applied only once, on the first parent visibility change, rather than in
             ' OnInitialized.
-            If m_TrewViewWidthInit Then
-                m_TrewViewWidthInit = False
+            If m_TreeViewWidthInit Then
+                m_TreeViewWidthInit = False
 
 			    UpdateTreeView()
 		    End If
@@ -1041,10 +1041,10 @@ Public Class ctrlDeviceCatalogue
         ' Only the catalogue stores the two filters. The dialogs always start with compatibility
         ' off and installed-only on.
         If m_Mode = enumCtrlMode.Catalogue Then
-            m_OnlyComatible = (Val(clsRegistry.GetSettingExt(m_Section, path, "OnlyCompatible", "0")) <> 0.0)
+            m_OnlyCompatible = (Val(clsRegistry.GetSettingExt(m_Section, path, "OnlyCompatible", "0")) <> 0.0)
             m_OnlyInstalled = (Val(clsRegistry.GetSettingExt(m_Section, path, "OnlyInstalled", "0")) <> 0.0)
         Else
-            m_OnlyComatible = False
+            m_OnlyCompatible = False
             m_OnlyInstalled = True
         End If
 
@@ -1053,7 +1053,7 @@ Public Class ctrlDeviceCatalogue
         ' The fields are set before the check boxes, so the CheckedChanged handlers find no
         ' difference and do not rebuild the catalogue during initialisation.
         chkShowHidden.Checked = m_ShowHidden
-        chkOnlyCompatibleDevices.Checked = m_OnlyComatible
+        chkOnlyCompatibleDevices.Checked = m_OnlyCompatible
         chkOnlyInstalledDevices.Checked = m_OnlyInstalled
 
     End Sub
@@ -1084,7 +1084,7 @@ Public Class ctrlDeviceCatalogue
         clsRegistry.SaveSettingExt(m_Section, path, "ShowHiddenDevices", CStr(IIf(m_ShowHidden, "1", "0")))
         ctrlDeviceList.SaveLayout(IO.Path.Combine(m_Section, path, ctrlDeviceList.Name))
         If m_Mode = enumCtrlMode.Catalogue Then
-            clsRegistry.SaveSettingExt(m_Section, path, "OnlyCompatible", CStr(IIf(m_OnlyComatible, "1", "0")))
+            clsRegistry.SaveSettingExt(m_Section, path, "OnlyCompatible", CStr(IIf(m_OnlyCompatible, "1", "0")))
             clsRegistry.SaveSettingExt(m_Section, path, "OnlyInstalled", CStr(IIf(m_OnlyInstalled, "1", "0")))
         End If
     End Sub
@@ -1099,14 +1099,14 @@ Public Class ctrlDeviceCatalogue
 		Dim project As IPACTwareProjectNode = m_PWBO.SelectedProjectNode
 
 		If project Is Nothing Then
-			m_SupoortedProtcol = Nothing
+			m_SupportedProtocols = Nothing
 		ElseIf project.CatalogueObject Is Nothing Then
-			m_SupoortedProtcol = New List(Of PACTwareProtocol)().AsReadOnly()
+			m_SupportedProtocols = New List(Of PACTwareProtocol)().AsReadOnly()
 		Else
-			m_SupoortedProtcol = project.CatalogueObject.SupportedProtocols
+			m_SupportedProtocols = project.CatalogueObject.SupportedProtocols
 		End If
 
-		If m_OnlyComatible Then
+		If m_OnlyCompatible Then
             UpdateNode(GetActivatedTree())
 		End If
 
@@ -1224,7 +1224,7 @@ Public Class ctrlDeviceCatalogue
             Dim bFlag As Boolean
             Dim trnod, subnod, curnod As TreeNode
             Dim trcol As TreeView
-            Dim coltype, colgroup, colprot, colname As clsCollection
+            Dim colvendor, colgroup, colprot, colname As clsCollection
             Dim index, subindex As Integer
             Dim nodecount, actiontype, imgindex As Integer
             Dim coldriver, colsubdrv, colproto As Integer
@@ -1421,7 +1421,7 @@ Public Class ctrlDeviceCatalogue
             With treeCompany.Nodes
                 .Clear()
 
-                coltype = New clsCollection
+                colvendor = New clsCollection
 
                 trnod = .Add(m_AllDevicesStr)
                 trnod.ImageIndex = CMAXIMAGE - 1
@@ -1435,7 +1435,7 @@ Public Class ctrlDeviceCatalogue
                             ' The vendor branch is built only when Add on the vendor key returns
                             ' True. The inner loop then starts at index and counts which kinds
                             ' this vendor has.
-                            bFlag = coltype.Add(.Vendor, .Vendor, Nothing, Nothing)
+                            bFlag = colvendor.Add(.Vendor, .Vendor, Nothing, Nothing)
 
                             If bFlag AndAlso m_OnlyInstalled Then
                                 bFlag = Not catlst(index).UpdateManagerNodeFlag
@@ -1860,15 +1860,15 @@ Public Class ctrlDeviceCatalogue
 
                 If (tree.SelectedNode IsNot Nothing) AndAlso (coldevice IsNot Nothing) Then
                     Dim seltype, selParent As Integer
-                    Dim [readonly] As Boolean = m_OnlyComatible
+                    Dim onlycompatible As Boolean = m_OnlyCompatible
                     Dim otherhidden As Boolean = m_ShowHidden And m_UserFlags(4)
                     Dim index As Integer
                     Const CSELECTNONE As String = ""
                     Dim selectedcompany As String = CSELECTNONE
                     Dim selectedgroup As String = CSELECTNONE
                     Dim selectedtype As Integer = -1
-                    Dim nodepath As String = CSELECTNONE
-                    Dim supprot As ReadOnlyCollection(Of PACTwareProtocol) = m_SupoortedProtcol
+                    Dim selectedprotocol As String = CSELECTNONE
+                    Dim supprot As ReadOnlyCollection(Of PACTwareProtocol) = m_SupportedProtocols
                     Dim flag As Boolean
 
                     With tree.SelectedNode
@@ -1881,7 +1881,7 @@ Public Class ctrlDeviceCatalogue
                                 ElseIf seltype = CTYPE_GROUP Then
                                     selectedgroup = .Text
                                 ElseIf seltype = CTYPE_PROTOCOL Then
-                                    nodepath = GetProtocolIdForTreeNode(tree.SelectedNode)
+                                    selectedprotocol = GetProtocolIdForTreeNode(tree.SelectedNode)
                                 Else
                                     selectedtype = seltype
                                 End If
@@ -1889,7 +1889,7 @@ Public Class ctrlDeviceCatalogue
                                 If seltype = CTYPE_GROUP Then
                                     selectedgroup = .Text
                                 ElseIf seltype = CTYPE_PROTOCOL Then
-                                    nodepath = GetProtocolIdForTreeNode(tree.SelectedNode)
+                                    selectedprotocol = GetProtocolIdForTreeNode(tree.SelectedNode)
                                 Else
                                     selectedtype = seltype
                                 End If
@@ -1898,7 +1898,7 @@ Public Class ctrlDeviceCatalogue
                                 ElseIf selParent = CTYPE_GROUP Then
                                     selectedgroup = .Parent.Text
                                 ElseIf selParent = CTYPE_PROTOCOL Then
-                                    nodepath = GetProtocolIdForTreeNode(tree.SelectedNode.Parent)
+                                    selectedprotocol = GetProtocolIdForTreeNode(tree.SelectedNode.Parent)
                                 End If
                             End If
                         End If
@@ -1915,10 +1915,10 @@ Public Class ctrlDeviceCatalogue
 
                             If flag Then
                                 'im Pfad steht ev. ein Protokoll ?
-                                If nodepath <> CSELECTNONE Then
+                                If selectedprotocol <> CSELECTNONE Then
                                     flag = False
                                     For index = 0 To .SupportedProtocols.Count - 1
-                                        If nodepath.Equals(.SupportedProtocols(index).Id, StringComparison.InvariantCultureIgnoreCase) Then
+                                        If selectedprotocol.Equals(.SupportedProtocols(index).Id, StringComparison.InvariantCultureIgnoreCase) Then
                                             flag = True
                                             Exit For
                                         End If
@@ -1926,7 +1926,7 @@ Public Class ctrlDeviceCatalogue
 
                                     If Not flag Then
                                         For index = 0 To .RequiredProtocols.Count - 1
-                                            If nodepath.Equals(.RequiredProtocols(index).Id, StringComparison.InvariantCultureIgnoreCase) Then
+                                            If selectedprotocol.Equals(.RequiredProtocols(index).Id, StringComparison.InvariantCultureIgnoreCase) Then
                                                 flag = True
                                                 Exit For
                                             End If
@@ -1967,7 +1967,7 @@ Public Class ctrlDeviceCatalogue
                                 End If
                             End If
                             If flag Then
-                                If m_Mode = enumCtrlMode.CatalogueAddDevice OrElse m_Mode = enumCtrlMode.CatalogueAddDeviceFromTopologyScan OrElse [readonly] Then
+                                If m_Mode = enumCtrlMode.CatalogueAddDevice OrElse m_Mode = enumCtrlMode.CatalogueAddDeviceFromTopologyScan OrElse onlycompatible Then
                                     If supprot IsNot Nothing Then
                                         flag = False
                                         For Each prot As PACTwareProtocol In supprot

@@ -10,7 +10,7 @@ Friend Module modGlobalConsts
     ''' literal, so all of them must change together.
     ''' </summary>
     Public Const CSETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}"
-    Public Const CADDDEVICEETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\AddDevice"
+    Public Const CADDDEVICESETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\AddDevice"
     Public Const CCATADMINSETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\CatAdmin"
     Public Const CCATALOGSETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\Catalog"
 
