@@ -36,8 +36,7 @@ Public Class ctrlDeviceCatalogue
 	Private Const CTYPE_COMPANY As Integer = CPACTWARE
 	''' <summary>
 	''' These two values are used only as Tags. Protocol nodes use image CGROUP and root nodes use
-	''' CROOT (CMAXIMAGE - 1). SelectNode compares against the literal 7 for the root, and
-	''' SetLanguage builds its type keys from these numbers.
+	''' CROOT (CMAXIMAGE - 1). SetLanguage builds its type keys from these numbers.
 	''' </summary>
 	Private Const CTYPE_PROTOCOL As Integer = 6
 	Private Const CTYPE_ROOT As Integer = 7
@@ -123,16 +122,16 @@ Public Class ctrlDeviceCatalogue
         Get
             Select Case m_Mode
                 Case enumCtrlMode.CatalogueAddDevice
-                    Return "{2B9452B1-1C0B-4836-8E30-DA78F9175F59}"
+                    Return CCLASSID_ADD_DEVICE
 
                 Case enumCtrlMode.CatalogueAddDeviceFromTopologyScan
-                    Return "{1BD0A45A-5983-4c56-B1A8-74795FA37088}"
+                    Return CCLASSID_ADD_DEVICE_TOPOLOGYSCAN
 
                 Case enumCtrlMode.CatalogueAdmin
-                    Return "{4EFCDD6B-1DF9-4EE6-8040-BD733F7CA97A}"
+                    Return CCLASSID_CATALOGUE_ADMIN
 
                 Case Else
-                    Return "{BE1C0D03-51CB-4727-8CE7-3ABE197A13A2}"
+                    Return CCLASSID_CATALOGUE_CONTROL
 
             End Select
 
@@ -224,11 +223,11 @@ Public Class ctrlDeviceCatalogue
                 m_UserFlags(4) = m_PWBO.UserRole >= seEnumPACTwareUserProfile.CBLibAdmin
 
                 Select Case str
-                    Case "####ADDDEVICE####"
+                    Case CUIADDDEVICE
                         m_Mode = enumCtrlMode.CatalogueAddDevice
-                    Case "####ADDDEVICETOPOLOGYSCAN####"
+                    Case CUIADDDEVICETOPOLOGYSCAN
                         m_Mode = enumCtrlMode.CatalogueAddDeviceFromTopologyScan
-                    Case "####CATALOGUEADMIN####"
+                    Case CUICATALOGUEADMIN
                         m_Mode = enumCtrlMode.CatalogueAdmin
                     Case Else
                         'Default Mode ist Katalog
@@ -1004,21 +1003,21 @@ Public Class ctrlDeviceCatalogue
 		Select Case m_Mode
             Case enumCtrlMode.CatalogueAdmin
                 sstr = "1"
-                path = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\CatAdmin"
+                path = CCATADMINSETTINGS
 
             Case enumCtrlMode.Catalogue
                 vstr = "1"
-                path = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\Catalog"
+                path = CCATALOGSETTINGS
 
             Case Else
-                path = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\AddDevice"
+                path = CADDDEVICESETTINGS
         End Select
 
         If m_Mode = enumCtrlMode.CatalogueAdmin Then
             ' SaveSettings stores ControlSize as Width & "x" & Height, for example "640x480". w is
             ' used as the width and str is then read as the height. A part that is not numeric
             ' leaves that dimension unchanged.
-            Dim str As String = clsRegistry.GetSettingExt(m_Section, path, "ControlSize", "")
+            Dim str As String = clsRegistry.GetSettingExt(m_Section, path, CCONTROLSIZE, "")
             Dim w As String = clsStringUtil.NextString(str, "x")
 
             If IsNumeric(w) Then Me.Width = CInt(Val(w))
@@ -1031,18 +1030,18 @@ Public Class ctrlDeviceCatalogue
             m_TreeViewVisible = True
         Else
             ' nach Projektnachmessung / Einstellung über Registry
-            m_TreeViewVisible = (Val(clsRegistry.GetSettingExt(m_Section, path, "TreeViewVisible", vstr)) <> 0.0)
+            m_TreeViewVisible = (Val(clsRegistry.GetSettingExt(m_Section, path, CTREEVIEWVIS, vstr)) <> 0.0)
         End If
         ' The stored width defaults to the current panel width and is capped at 70% of the primary
         ' screen's working area; a 1920-pixel-wide area gives a cap of 1344.
-        m_TreeViewWidth = CInt(Val(clsRegistry.GetSettingExt(m_Section, path, "TreeViewWidth", pnlLeft.Width.ToString())))
+        m_TreeViewWidth = CInt(Val(clsRegistry.GetSettingExt(m_Section, path, CTREEVIEWWIDTH, pnlLeft.Width.ToString())))
         m_TreeViewWidth = CInt(Math.Min(Screen.PrimaryScreen.WorkingArea.Width * 0.7, m_TreeViewWidth))
-        m_ShowHidden = (Val(clsRegistry.GetSettingExt(m_Section, path, "ShowHiddenDevices", sstr)) <> 0.0)
+        m_ShowHidden = (Val(clsRegistry.GetSettingExt(m_Section, path, CSHOWHIDDEN, sstr)) <> 0.0)
         ' Only the catalogue stores the two filters. The dialogs always start with compatibility
         ' off and installed-only on.
         If m_Mode = enumCtrlMode.Catalogue Then
-            m_OnlyCompatible = (Val(clsRegistry.GetSettingExt(m_Section, path, "OnlyCompatible", "0")) <> 0.0)
-            m_OnlyInstalled = (Val(clsRegistry.GetSettingExt(m_Section, path, "OnlyInstalled", "0")) <> 0.0)
+            m_OnlyCompatible = (Val(clsRegistry.GetSettingExt(m_Section, path, CONLYCOMPATIBLE, "0")) <> 0.0)
+            m_OnlyInstalled = (Val(clsRegistry.GetSettingExt(m_Section, path, CONLYINSTALLED, "0")) <> 0.0)
         Else
             m_OnlyCompatible = False
             m_OnlyInstalled = True
@@ -1062,30 +1061,30 @@ Public Class ctrlDeviceCatalogue
         Dim path As String
         Select Case m_Mode
             Case enumCtrlMode.CatalogueAdmin
-                path = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\CatAdmin"
+                path = CCATADMINSETTINGS
 
             Case enumCtrlMode.Catalogue
-                path = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\Catalog"
+                path = CCATALOGSETTINGS
 
             Case Else
-                path = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\AddDevice"
+                path = CADDDEVICESETTINGS
         End Select
 
         ' Problem: Wenn es vor dem Speichern Settings gab, bleiben die weg. Man pflegt immer einund das
         ' andere weg, das fdr dieses Ctrl nicht gilt.
 
         If m_Mode = enumCtrlMode.CatalogueAdmin Then
-            clsRegistry.SaveSettingExt(m_Section, path, "ControlSize", Width & "x" & Height)
+            clsRegistry.SaveSettingExt(m_Section, path, CCONTROLSIZE, Width & "x" & Height)
         End If
-        clsRegistry.SaveSettingExt(m_Section, path, "TreeViewVisible", CStr(IIf(m_TreeViewVisible, "1", "0")))
+        clsRegistry.SaveSettingExt(m_Section, path, CTREEVIEWVIS, CStr(IIf(m_TreeViewVisible, "1", "0")))
         ' While the tree is hidden, pnlLeft is hidden, so the width kept from before hiding is
         ' stored instead.
-        clsRegistry.SaveSettingExt(m_Section, path, "TreeViewWidth", CStr(IIf(m_TreeViewVisible, pnlLeft.Width, m_TreeViewWidth)))
-        clsRegistry.SaveSettingExt(m_Section, path, "ShowHiddenDevices", CStr(IIf(m_ShowHidden, "1", "0")))
+        clsRegistry.SaveSettingExt(m_Section, path, CTREEVIEWWIDTH, CStr(IIf(m_TreeViewVisible, pnlLeft.Width, m_TreeViewWidth)))
+        clsRegistry.SaveSettingExt(m_Section, path, CSHOWHIDDEN, CStr(IIf(m_ShowHidden, "1", "0")))
         ctrlDeviceList.SaveLayout(IO.Path.Combine(m_Section, path, ctrlDeviceList.Name))
         If m_Mode = enumCtrlMode.Catalogue Then
-            clsRegistry.SaveSettingExt(m_Section, path, "OnlyCompatible", CStr(IIf(m_OnlyCompatible, "1", "0")))
-            clsRegistry.SaveSettingExt(m_Section, path, "OnlyInstalled", CStr(IIf(m_OnlyInstalled, "1", "0")))
+            clsRegistry.SaveSettingExt(m_Section, path, CONLYCOMPATIBLE, CStr(IIf(m_OnlyCompatible, "1", "0")))
+            clsRegistry.SaveSettingExt(m_Section, path, CONLYINSTALLED, CStr(IIf(m_OnlyInstalled, "1", "0")))
         End If
     End Sub
 
@@ -1326,9 +1325,9 @@ Public Class ctrlDeviceCatalogue
                 While Not IsNothing(curnod)
                     actiontype = CInt(curnod.Tag)
                     If actiontype = CTYPE_INTERFACE Or actiontype = CTYPE_DEVICE Or actiontype = CTYPE_GATEWAY Or actiontype = CTYPE_BLOCK Or actiontype = CTYPE_ROOT Then
-                        selpath = CStr(curnod.Tag) & vbCr & selpath
+                        selpath = CStr(curnod.Tag) & CNODE_PATH_DELIMITER & selpath
                     Else
-                        selpath = curnod.Text & vbCr & selpath
+                        selpath = curnod.Text & CNODE_PATH_DELIMITER & selpath
                     End If
                     nodecount += 1
                     curnod = curnod.Parent
@@ -1347,9 +1346,9 @@ Public Class ctrlDeviceCatalogue
             With treeTyp.Nodes
                 .Clear()
                 trnod = .Add(m_AllDevicesStr)
-                ' Root nodes use image CMAXIMAGE - 1 (6) but carry Tag CTYPE_ROOT (7).
-                trnod.ImageIndex = CMAXIMAGE - 1
-                trnod.SelectedImageIndex = CMAXIMAGE - 1
+                ' Root nodes use image CROOT (6) but carry Tag CTYPE_ROOT (7).
+                trnod.ImageIndex = CROOT
+                trnod.SelectedImageIndex = CROOT
                 trnod.Tag = CTYPE_ROOT
 
                 With trnod.Nodes
@@ -1424,8 +1423,8 @@ Public Class ctrlDeviceCatalogue
                 colvendor = New clsCollection
 
                 trnod = .Add(m_AllDevicesStr)
-                trnod.ImageIndex = CMAXIMAGE - 1
-                trnod.SelectedImageIndex = CMAXIMAGE - 1
+                trnod.ImageIndex = CROOT
+                trnod.SelectedImageIndex = CROOT
                 trnod.Tag = CTYPE_ROOT
 
                 For index = 0 To catlst.Count - 1
@@ -1446,7 +1445,7 @@ Public Class ctrlDeviceCatalogue
                                 subnod = trnod.Nodes.Add(drv)
                                 ' Vendor icons are listed in ICONS\ICONS.INI under the program
                                 ' path. A missing entry or an unreadable file falls back to image
-                                ' 5 (CPACTWARE).
+                                ' CPACTWARE.
                                 iconfile = clsInifile.GetSettingIni(m_Source.PACTware.Path & "ICONS\ICONS.INI", "VENDORICONS", .Vendor, "")
                                 If iconfile <> "" Then
                                     Try
@@ -1455,10 +1454,10 @@ Public Class ctrlDeviceCatalogue
                                         img.Dispose()
                                         imgindex = imgTree.Images.Count - 1
                                     Catch ex As Exception
-                                        imgindex = 5
+                                        imgindex = CPACTWARE
                                     End Try
                                 Else
-                                    imgindex = 5
+                                    imgindex = CPACTWARE
                                 End If
                                 subnod.ImageIndex = imgindex
                                 subnod.SelectedImageIndex = imgindex
@@ -1548,8 +1547,8 @@ Public Class ctrlDeviceCatalogue
                 colprot = New clsCollection
 
                 trnod = .Add(m_AllDevicesStr)
-                trnod.ImageIndex = CMAXIMAGE - 1
-                trnod.SelectedImageIndex = CMAXIMAGE - 1
+                trnod.ImageIndex = CROOT
+                trnod.SelectedImageIndex = CROOT
                 trnod.Tag = CTYPE_ROOT
 
                 With trnod.Nodes
@@ -1671,8 +1670,8 @@ Public Class ctrlDeviceCatalogue
                 colgroup = New clsCollection
 
                 trnod = .Add(m_AllDevicesStr)
-                trnod.ImageIndex = CMAXIMAGE - 1
-                trnod.SelectedImageIndex = CMAXIMAGE - 1
+                trnod.ImageIndex = CROOT
+                trnod.SelectedImageIndex = CROOT
                 trnod.Tag = CTYPE_ROOT
 
                 For Each catitm As clsCatalogueItem In catlst
@@ -1796,9 +1795,8 @@ Public Class ctrlDeviceCatalogue
                 For act = 0 To pathtokenlist.Length - 1
                     If IsNumeric(pathtokenlist(act)) Then
                         actiontype = Int32.Parse(pathtokenlist(act))
-                        ' 7 is CTYPE_ROOT. The walk already starts at Nodes(0), so the root token
-                        ' does not move it.
-                        If actiontype <> 7 Then
+                        ' The walk already starts at Nodes(0), so the root token does not move it.
+                        If actiontype <> CTYPE_ROOT Then
                             treenode = treenode.FirstNode
 
                             While Not IsNothing(treenode)

@@ -5,24 +5,16 @@ Friend Module modGlobalConsts
 
     'User Interface Views constants
     Public Const CWINDOWDEFAULT As String = "PACTWAREWNDPOS.DEF"
-    ''' <summary>
-    ''' The GUID in this path is the same as CCLASSID_ADDIN, and the three subpaths below repeat the
-    ''' literal, so all of them must change together.
-    ''' </summary>
-    Public Const CSETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}"
-    Public Const CADDDEVICESETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\AddDevice"
-    Public Const CCATADMINSETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\CatAdmin"
-    Public Const CCATALOGSETTINGS As String = "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\Catalog"
+    Public Const CSETTINGS As String = "Settings\" & CCLASSID_ADDIN
+    Public Const CADDDEVICESETTINGS As String = CSETTINGS & "\AddDevice"
+    Public Const CCATADMINSETTINGS As String = CSETTINGS & "\CatAdmin"
+    Public Const CCATALOGSETTINGS As String = CSETTINGS & "\Catalog"
 
     'FDT XMLNameSpace NodeNames
     Public Const CFDT_VERSIONINFO As String = "fdt:VersionInformation"
     Public Const CFDT_DEVICETYPE As String = "fdt:DtmDeviceType"
-    ''' <summary>
-    ''' These are child paths under CFDT_VERSIONINFO with the same fdt prefix, so renaming that node
-    ''' means changing all three strings.
-    ''' </summary>
-    Public Const CFDT_VERSIONINFO_VERSION As String = "fdt:VersionInformation/version"
-    Public Const CFDT_VERSIONINFO_DATE As String = "fdt:VersionInformation/date"
+    Public Const CFDT_VERSIONINFO_VERSION As String = CFDT_VERSIONINFO & "/version"
+    Public Const CFDT_VERSIONINFO_DATE As String = CFDT_VERSIONINFO & "/date"
 
     'Debug Mode Class ID
     Public Const CCLASSID_DEBUG As String = "{2AC3D974-B4C8-4206-BAF8-631B553864C8}"
