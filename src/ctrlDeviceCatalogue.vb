@@ -270,7 +270,7 @@ Public Class ctrlDeviceCatalogue
 				pnlModule.Visible = m_Mode <> enumCtrlMode.Catalogue
                 ' Admin mode uses a lower bottom area (49 against 56) because it shows the check
                 ' buttons instead of the description label.
-                pnlModule.Height = CInt(IIf(m_Mode = enumCtrlMode.CatalogueAdmin, BOTTOMAREA_ADMIN_HEIGHT, BOTTOMAREA_NORMAL_HEIGHT))
+                pnlModule.Height = If(m_Mode = enumCtrlMode.CatalogueAdmin, BOTTOMAREA_ADMIN_HEIGHT, BOTTOMAREA_NORMAL_HEIGHT)
 
                 SetSelectedProjectNode()
 
@@ -616,8 +616,8 @@ Public Class ctrlDeviceCatalogue
             End If
             pnlTree.Visible = False
         End If
-		TitleBar1.ArrowButton = CType(IIf(m_TreeViewVisible, Global.Crownwood.DotNetMagic.Controls.ArrowButton.Left, Global.Crownwood.DotNetMagic.Controls.ArrowButton.Right), Crownwood.DotNetMagic.Controls.ArrowButton)
-		btShowTreeView.ImageIndex = CInt(IIf(m_TreeViewVisible, 0, 1))
+		TitleBar1.ArrowButton = If(m_TreeViewVisible, Crownwood.DotNetMagic.Controls.ArrowButton.Left, Crownwood.DotNetMagic.Controls.ArrowButton.Right)
+		btShowTreeView.ImageIndex = If(m_TreeViewVisible, 0, 1)
     End Sub
 
     Private Function GetActivatedTree() As TreeView
@@ -1076,15 +1076,15 @@ Public Class ctrlDeviceCatalogue
         If m_Mode = enumCtrlMode.CatalogueAdmin Then
             clsRegistry.SaveSettingExt(m_Section, path, CCONTROLSIZE, Width & "x" & Height)
         End If
-        clsRegistry.SaveSettingExt(m_Section, path, CTREEVIEWVIS, CStr(IIf(m_TreeViewVisible, "1", "0")))
+        clsRegistry.SaveSettingExt(m_Section, path, CTREEVIEWVIS, If(m_TreeViewVisible, "1", "0"))
         ' While the tree is hidden, pnlLeft is hidden, so the width kept from before hiding is
         ' stored instead.
-        clsRegistry.SaveSettingExt(m_Section, path, CTREEVIEWWIDTH, CStr(IIf(m_TreeViewVisible, pnlLeft.Width, m_TreeViewWidth)))
-        clsRegistry.SaveSettingExt(m_Section, path, CSHOWHIDDEN, CStr(IIf(m_ShowHidden, "1", "0")))
+        clsRegistry.SaveSettingExt(m_Section, path, CTREEVIEWWIDTH, CStr(If(m_TreeViewVisible, pnlLeft.Width, m_TreeViewWidth)))
+        clsRegistry.SaveSettingExt(m_Section, path, CSHOWHIDDEN, If(m_ShowHidden, "1", "0"))
         ctrlDeviceList.SaveLayout(IO.Path.Combine(m_Section, path, ctrlDeviceList.Name))
         If m_Mode = enumCtrlMode.Catalogue Then
-            clsRegistry.SaveSettingExt(m_Section, path, CONLYCOMPATIBLE, CStr(IIf(m_OnlyCompatible, "1", "0")))
-            clsRegistry.SaveSettingExt(m_Section, path, CONLYINSTALLED, CStr(IIf(m_OnlyInstalled, "1", "0")))
+            clsRegistry.SaveSettingExt(m_Section, path, CONLYCOMPATIBLE, If(m_OnlyCompatible, "1", "0"))
+            clsRegistry.SaveSettingExt(m_Section, path, CONLYINSTALLED, If(m_OnlyInstalled, "1", "0"))
         End If
     End Sub
 
@@ -1177,16 +1177,15 @@ Public Class ctrlDeviceCatalogue
         m_DeviceStr = m_Source.MainLanguage.GetString(sectionname, "Device", "Gerät")
         m_GatewayStr = m_Source.MainLanguage.GetString(sectionname, "Gateway", "Gateway")
         m_NoDevicesStr = m_Source.MainLanguage.GetString(sectionname, "NoDevices", "Keine Geräte zum Auswahl")
-        ' Str returns a leading blank for positive numbers, so Trim gives keys such as "Type3".
-        ' CTYPE_PROTOCOL gets no text, and SetTreeInfo leaves protocol nodes without a
-        ' description.
-        m_TypeDescriptionStr(CTYPE_INTERFACE) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_INTERFACE)), "Treiber")
-        m_TypeDescriptionStr(CTYPE_DEVICE) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_DEVICE)), "Gerät(e)")
-        m_TypeDescriptionStr(CTYPE_GATEWAY) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_GATEWAY)), "Gateway(s)")
-        m_TypeDescriptionStr(CTYPE_BLOCK) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_BLOCK)), "Blockgerät(e)")
-        m_TypeDescriptionStr(CTYPE_GROUP) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_GROUP)), "DTM Komponente(n)")
-        m_TypeDescriptionStr(CTYPE_COMPANY) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_COMPANY)), "DTM Komponente(n)")
-        m_TypeDescriptionStr(CTYPE_ROOT) = m_Source.MainLanguage.GetString(sectionname, "Type" & Trim(Str(CTYPE_ROOT)), "Alle Geräte")
+        ' The keys are "Type" and the number, such as "Type3". CTYPE_PROTOCOL gets no text, and
+        ' SetTreeInfo leaves protocol nodes without a description.
+        m_TypeDescriptionStr(CTYPE_INTERFACE) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_INTERFACE, "Treiber")
+        m_TypeDescriptionStr(CTYPE_DEVICE) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_DEVICE, "Gerät(e)")
+        m_TypeDescriptionStr(CTYPE_GATEWAY) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_GATEWAY, "Gateway(s)")
+        m_TypeDescriptionStr(CTYPE_BLOCK) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_BLOCK, "Blockgerät(e)")
+        m_TypeDescriptionStr(CTYPE_GROUP) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_GROUP, "DTM Komponente(n)")
+        m_TypeDescriptionStr(CTYPE_COMPANY) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_COMPANY, "DTM Komponente(n)")
+        m_TypeDescriptionStr(CTYPE_ROOT) = m_Source.MainLanguage.GetString(sectionname, "Type" & CTYPE_ROOT, "Alle Geräte")
 
         TabPageCompany.Title = m_Source.MainLanguage.GetString(sectionname, "TabPageCompany", "Hersteller")
         TabPageTyp.Title = m_Source.MainLanguage.GetString(sectionname, "TabPageTyp", "Typ")
@@ -1206,7 +1205,7 @@ Public Class ctrlDeviceCatalogue
 
         TitleBar1.Text = m_Source.MainLanguage.GetString(sectionname, "TitleBar1", "Baum-Ansicht")
 
-        m_NameStr = DirectCast(m_Source, IPACTwareInfomation).Name
+        m_NameStr = m_Source.Name
 
         If refreshcatalogueflag Then
             RefreshCatalogue(False)
