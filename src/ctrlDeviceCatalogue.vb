@@ -1222,15 +1222,14 @@ Public Class ctrlDeviceCatalogue
             Dim bFlag As Boolean
             Dim trnod, subnod, curnod As TreeNode
             Dim trcol As TreeView
-            Dim colvendor, colgroup, colprot, colname As clsCollection
+            Dim colvendor, colgroup, colprot As clsCollection
             Dim index, subindex As Integer
-            Dim nodecount, actiontype, imgindex As Integer
+            Dim actiontype, imgindex As Integer
             Dim coldriver, colsubdrv, colproto As Integer
             Dim iconfile As String
             Dim img As Image
             Dim drv As String
             Dim prot As PACTwareProtocol
-            Dim protname As String
             Dim showhidden As Boolean
             Dim selpath As String
 
@@ -1320,7 +1319,6 @@ Public Class ctrlDeviceCatalogue
             If Not IsNothing(trcol) AndAlso Not IsNothing(trcol.SelectedNode) Then
                 curnod = trcol.SelectedNode
 
-                nodecount = 0
                 While Not IsNothing(curnod)
                     actiontype = CInt(curnod.Tag)
                     If actiontype = CTYPE_INTERFACE Or actiontype = CTYPE_DEVICE Or actiontype = CTYPE_GATEWAY Or actiontype = CTYPE_BLOCK Or actiontype = CTYPE_ROOT Then
@@ -1328,7 +1326,6 @@ Public Class ctrlDeviceCatalogue
                     Else
                         selpath = curnod.Text & CNODE_PATH_DELIMITER & selpath
                     End If
-                    nodecount += 1
                     curnod = curnod.Parent
                 End While
 
@@ -1464,8 +1461,6 @@ Public Class ctrlDeviceCatalogue
 
                                 curnod = subnod
 
-                                colgroup = New clsCollection
-                                colname = New clsCollection
                                 coldriver = 0
                                 colsubdrv = 0
                                 colproto = 0
@@ -1474,22 +1469,6 @@ Public Class ctrlDeviceCatalogue
                                 For subindex = index To catlst.Count - 1
                                     With catlst(subindex).Node
                                         If .Vendor = drv Then
-                                            colgroup.Add(.Group, .Group, Nothing, Nothing)
-                                            colprot = New clsCollection
-                                            With .RequiredProtocols
-                                                For i As Integer = 0 To .Count - 1
-                                                    protname = .Item(i).Name
-                                                    colname.Add(.Item(i), protname, Nothing, Nothing)
-                                                Next
-                                            End With
-                                            With .SupportedProtocols
-                                                For i As Integer = 0 To .Count - 1
-                                                    protname = .Item(i).Name
-                                                    colname.Add(.Item(i), protname, Nothing, Nothing)
-                                                Next
-                                            End With
-
-
                                             If .RequiredProtocols.Count > 0 Then
                                                 If .SupportedProtocols.Count > 0 Then
                                                     colproto += 1
