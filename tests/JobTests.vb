@@ -59,7 +59,7 @@ Public Class JobTests
             Assert.Null(host.Kernel.SelectedCatalogueNode)
             Assert.Equal("U1", host.Kernel.SelectedUpdateManagerCatalogueNode.Id)
             host.Kernel.BeginSetSelectedCatalogueNode("", host.Kernel.FindCatalogueNode("G1"), Nothing, Nothing)
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("G1", host.UI.ctrlDeviceList.SelectedItem.Id)
         End Using
     End Sub
@@ -106,14 +106,14 @@ Public Class JobTests
             Assert.Equal("V1", host.Rows())
             host.Pick("V1")
             host.UI.btOk.PerformClick()
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("V1", host.Kernel.SelectedCatalogueNode.Id)
             Assert.True(host.Window.IsDisposed)
 
             Dim scan As PWCATALOGUE.ctrlDeviceCatalogue = host.Open(TestHost.TOPOLOGYSCAN)
             Assert.Equal("Device for", scan.ParentForm.Text)
             scan.btCancel.PerformClick()
-            host.Pump()
+            TestHost.Pump()
             Assert.Null(host.Kernel.SelectedCatalogueNode)
             Assert.True(scan.IsDisposed)
         End Using
@@ -147,7 +147,7 @@ Public Class JobTests
             Next
             host.Window.ClientSize = New Size(700, 420)
             host.UI.btOk.PerformClick()
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal({"H1", "V2"}, written.OrderBy(Function(s) s))
             Assert.True(host.Kernel.FindCatalogueNode("H1").Visible)
             Assert.False(host.Kernel.FindCatalogueNode("V2").Visible)
@@ -163,27 +163,27 @@ Public Class JobTests
         Using host As New TestHost(TestHost.CATALOGUE)
             host.EditFrame(Function(x) x.Replace("</catalogue>", "<entry id='N1' dtmid='T9' vendor='Nova' group='Com' description='N1'><supported id='P1' name='Bus'/></entry></catalogue>"))
             host.Kernel.RescanCatalogue()
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("Acme,Bolt,Nova", TestHost.Children(host.Node()))
             host.EditFrame(Function(x) x.Replace("</update>", "<entry id='U3' dtmid='T10' vendor='Bolt' group='Com' description='U3'/></update>"))
             host.Kernel.UpdateInformation()
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("D1,D2,G1,N1,U1,U3,V1,V2", host.Rows())
 
             host.UI.ctrlDeviceList.SearchBox.Text = "V1"
             Assert.Equal("V1", host.Rows())
             host.Kernel.NewProject()
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("", host.UI.ctrlDeviceList.SearchBox.Text)
 
             host.UI.chkOnlyCompatibleDevices.Checked = True
             Assert.Equal("U1,V1", host.Rows())
             ' A project node without a catalogue object supports no protocol.
             host.Kernel.SelectProjectNode(New Frame.clsProjectNode(Nothing))
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("", host.Rows())
             host.Kernel.SelectProjectNode(host.ProjectNode("D1"))
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("G1", host.Rows())
 
             ' A visibility change only marks the catalogue; the next click rebuilds it.
@@ -244,7 +244,7 @@ Public Class JobTests
 
             Dim list As Object = host.UI.ctrlDeviceList
             host.UI.ChangeLanguage(1031)
-            host.Pump()
+            TestHost.Pump()
             Assert.NotSame(list, host.UI.ctrlDeviceList)
             Assert.Equal("Hersteller", host.UI.TabPageCompany.Title)
             Assert.Equal("Alle Geräte", host.Node().Text)

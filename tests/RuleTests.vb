@@ -20,7 +20,7 @@ Public Class RuleTests
             ' Without a selected project node only entries that require no protocol fit.
             host.UI.chkOnlyCompatibleDevices.Checked = True
             host.Kernel.SelectProjectNode(Nothing)
-            host.Pump()
+            TestHost.Pump()
             host.SelectNode()
             Assert.Equal("D1,D2", host.Rows())
         End Using
@@ -33,7 +33,7 @@ Public Class RuleTests
             Dim found As New List(Of String)
             For Each nod As TreeNode In tree.Nodes(0).Nodes.Cast(Of TreeNode)().Where(Function(n) n.Text = "Bus").ToList()
                 tree.SelectedNode = nod
-                host.Pump()
+                TestHost.Pump()
                 ' P1: driver D1 and gateway G1; P2: driver D2 and device V2; each node's own children.
                 found.Add(host.Rows() & "|" & TestHost.Children(nod))
             Next
@@ -46,7 +46,7 @@ Public Class RuleTests
         Using host As New TestHost(TestHost.CATALOGUE)
             host.SelectNode("Bolt", "Gateway")
             host.Kernel.RescanCatalogue()
-            host.Pump()
+            TestHost.Pump()
             Assert.Equal("All devices\Bolt\Gateway", host.UI.treeCompany.SelectedNode.FullPath)
             Assert.Equal("G1", host.Rows())
         End Using
