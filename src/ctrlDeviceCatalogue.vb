@@ -647,9 +647,9 @@ Public Class ctrlDeviceCatalogue
 
             Dim mni As MenuItem = TryCast(sender, MenuItem)
             If mni IsNot Nothing Then
-                Dim btag As IPACTwareCatalogueNode = TryCast(mni.Tag, IPACTwareCatalogueNode)
-                If btag IsNot Nothing Then
-                    AsyncActionHelper.ShowModalWindow(m_Source.PWPOUiKernel, btag, PACTwareEnumUserinterfaceType.Configurationwindow, "", Nothing)
+                Dim catnod As IPACTwareCatalogueNode = TryCast(mni.Tag, IPACTwareCatalogueNode)
+                If catnod IsNot Nothing Then
+                    AsyncActionHelper.ShowModalWindow(m_Source.PWPOUiKernel, catnod, PACTwareEnumUserinterfaceType.Configurationwindow, "", Nothing)
                 End If
             End If
 
@@ -666,9 +666,9 @@ Public Class ctrlDeviceCatalogue
 
             Dim mni As MenuItem = TryCast(sender, MenuItem)
             If mni IsNot Nothing Then
-                Dim btag As IPACTwareCatalogueNode = TryCast(mni.Tag, IPACTwareCatalogueNode)
-                If btag IsNot Nothing Then
-                    AddNode(btag)
+                Dim catnod As IPACTwareCatalogueNode = TryCast(mni.Tag, IPACTwareCatalogueNode)
+                If catnod IsNot Nothing Then
+                    AddNode(catnod)
                 End If
             End If
 
@@ -1221,14 +1221,14 @@ Public Class ctrlDeviceCatalogue
             Dim oldlst As List(Of clsCatalogueItem)
             Dim bFlag As Boolean
             Dim trnod, subnod, curnod As TreeNode
-            Dim trcol As TreeView
+            Dim tree As TreeView
             Dim colvendor, colgroup, colprot As clsCollection
             Dim index, subindex As Integer
-            Dim actiontype, imgindex As Integer
+            Dim nodetype, imgindex As Integer
             Dim coldriver, colsubdrv, colproto As Integer
             Dim iconfile As String
             Dim img As Image
-            Dim drv As String
+            Dim nodetext As String
             Dim prot As PACTwareProtocol
             Dim showhidden As Boolean
             Dim selpath As String
@@ -1314,14 +1314,14 @@ Public Class ctrlDeviceCatalogue
             ' Fixed-type nodes (root, driver, device, gateway, block) are stored by their Tag
             ' number and named nodes by their text. For example, a Gateway node under vendor "X"
             ' gives "7", vbCr, "X", vbCr, "2", vbCr; SelectNode skips the trailing empty token.
-            trcol = GetActivatedTree()
+            tree = GetActivatedTree()
             selpath = ""
-            If Not IsNothing(trcol) AndAlso Not IsNothing(trcol.SelectedNode) Then
-                curnod = trcol.SelectedNode
+            If Not IsNothing(tree) AndAlso Not IsNothing(tree.SelectedNode) Then
+                curnod = tree.SelectedNode
 
                 While Not IsNothing(curnod)
-                    actiontype = CInt(curnod.Tag)
-                    If actiontype = CTYPE_INTERFACE Or actiontype = CTYPE_DEVICE Or actiontype = CTYPE_GATEWAY Or actiontype = CTYPE_BLOCK Or actiontype = CTYPE_ROOT Then
+                    nodetype = CInt(curnod.Tag)
+                    If nodetype = CTYPE_INTERFACE Or nodetype = CTYPE_DEVICE Or nodetype = CTYPE_GATEWAY Or nodetype = CTYPE_BLOCK Or nodetype = CTYPE_ROOT Then
                         selpath = CStr(curnod.Tag) & CNODE_PATH_DELIMITER & selpath
                     Else
                         selpath = curnod.Text & CNODE_PATH_DELIMITER & selpath
@@ -1404,7 +1404,7 @@ Public Class ctrlDeviceCatalogue
                         subnod.SelectedImageIndex = CTYPE_DEVICE
                         subnod.Tag = CTYPE_DEVICE
                     End If
-                End With 'index
+                End With
                 trnod.Expand()
             End With 'treeTyp.Nodes
 
@@ -1437,8 +1437,8 @@ Public Class ctrlDeviceCatalogue
                             End If
 
                             If bFlag Then
-                                drv = .Vendor
-                                subnod = trnod.Nodes.Add(drv)
+                                nodetext = .Vendor
+                                subnod = trnod.Nodes.Add(nodetext)
                                 ' Vendor icons are listed in ICONS\ICONS.INI under the program
                                 ' path. A missing entry or an unreadable file falls back to image
                                 ' CPACTWARE.
@@ -1468,7 +1468,7 @@ Public Class ctrlDeviceCatalogue
 
                                 For subindex = index To catlst.Count - 1
                                     With catlst(subindex).Node
-                                        If .Vendor = drv Then
+                                        If .Vendor = nodetext Then
                                             If .RequiredProtocols.Count > 0 Then
                                                 If .SupportedProtocols.Count > 0 Then
                                                     colproto += 1
@@ -1538,11 +1538,11 @@ Public Class ctrlDeviceCatalogue
                                     ' entries yields one node. Names are not unique, which is why
                                     ' GetProtocolIdForTreeNode is needed.
                                     colprot.Add(prot, prot.Id, Nothing, Nothing)
-                                Next 'driver
+                                Next
 
                                 For Each prot In .SupportedProtocols
                                     colprot.Add(prot, prot.Id, Nothing, Nothing)
-                                Next 'driver
+                                Next
                             End If
                         End With
                     Next
@@ -1633,7 +1633,7 @@ Public Class ctrlDeviceCatalogue
 
                     Next
 
-                End With 'index
+                End With
                 trnod.Expand()
             End With 'treeProtocoll.Nodes
 
@@ -1658,8 +1658,8 @@ Public Class ctrlDeviceCatalogue
                             bFlag = colgroup.Add(.Group, .Group, Nothing, Nothing)
 
                             If bFlag Then
-                                drv = .Group
-                                subnod = trnod.Nodes.Add(drv)
+                                nodetext = .Group
+                                subnod = trnod.Nodes.Add(nodetext)
                                 subnod.ImageIndex = CGROUP
                                 subnod.SelectedImageIndex = CGROUP
                                 subnod.Tag = CGROUP
@@ -1671,7 +1671,7 @@ Public Class ctrlDeviceCatalogue
 
                                 For subindex = 0 To catlst.Count - 1
                                     With catlst(subindex).Node
-                                        If .Group = drv Then
+                                        If .Group = nodetext Then
                                             If .RequiredProtocols.Count > 0 Then
                                                 If .SupportedProtocols.Count > 0 Then
                                                     colproto += 1
@@ -1758,8 +1758,8 @@ Public Class ctrlDeviceCatalogue
 
             Dim pathtokenlist As String()
             Dim ret As Boolean = False
-            Dim act, actiontype As Integer
-            Dim drv As String
+            Dim act, nodetype As Integer
+            Dim nodetext As String
             Dim treeview As TreeView
             Dim treenode As TreeNode
 
@@ -1772,26 +1772,26 @@ Public Class ctrlDeviceCatalogue
                 treenode = treeview.Nodes(0)
                 For act = 0 To pathtokenlist.Length - 1
                     If IsNumeric(pathtokenlist(act)) Then
-                        actiontype = Int32.Parse(pathtokenlist(act))
+                        nodetype = Int32.Parse(pathtokenlist(act))
                         ' The walk already starts at Nodes(0), so the root token does not move it.
-                        If actiontype <> CTYPE_ROOT Then
+                        If nodetype <> CTYPE_ROOT Then
                             treenode = treenode.FirstNode
 
                             While Not IsNothing(treenode)
-                                If CInt(treenode.Tag) = actiontype Then Exit While
+                                If CInt(treenode.Tag) = nodetype Then Exit While
                                 treenode = treenode.NextNode
-                            End While  'Driver
+                            End While
                         End If
 
                     Else
-                        drv = pathtokenlist(act)
-                        If drv.Length > 0 Then
+                        nodetext = pathtokenlist(act)
+                        If nodetext.Length > 0 Then
                             treenode = treenode.FirstNode
 
                             While Not IsNothing(treenode)
-                                If treenode.Text = drv Then Exit While
+                                If treenode.Text = nodetext Then Exit While
                                 treenode = treenode.NextNode
-                            End While  'Driver
+                            End While
                         End If
 
                     End If
